@@ -9,6 +9,28 @@ Partial Public Class FrmFormatAB
     Inherits Form
 
     ''' <summary>
+    ''' The open document's path, kept in Common.FileNameG; empty for a new document.
+    ''' </summary>
+    Private Property FileName() As String
+        Get
+            Return FileNameG
+        End Get
+        Set(ByVal value As String)
+            FileNameG = value
+        End Set
+    End Property
+
+    ' True until Load has loaded the template, so that its New skips the save prompt.
+    Private IsInInit As Boolean = True
+
+    Private BasicPages_IsLoaded As Boolean
+    Private Matrix0Page_IsLoaded As Boolean
+    Private Matrix1Page_IsLoaded As Boolean
+    Private Matrix2Page_IsLoaded As Boolean
+    Private Matrix3Page_IsLoaded As Boolean
+    Private MacroKeysPage_IsLoaded As Boolean
+
+    ''' <summary>
     ''' Startup runs in order. It lays out the tabs and fills the Basic page. It then loads the
     ''' template through the New handler, configures the dialogs, clears IsInInit and shows the
     ''' splash, before sizing the form.
@@ -125,7 +147,7 @@ Partial Public Class FrmFormatAB
         ' CheckModified compare against the template.
         FileName = ""
         ' The template must exist next to the executable; File.Open throws if it is missing.
-        fs = System.IO.File.Open(Application.StartupPath + "\FormatABTpl-SK5213.bin", IO.FileMode.Open, IO.FileAccess.Read)
+        fs = System.IO.File.Open(System.IO.Path.Combine(Application.StartupPath, FormatABTplFileName), IO.FileMode.Open, IO.FileAccess.Read)
         FormatABG.Load(fs)
         fs.Close()
         ' The flags are reset before LoadData, because otherwise the Basic page would keep showing
@@ -263,7 +285,7 @@ Partial Public Class FrmFormatAB
         ' An unsaved document has no file of its own, so the template that New loaded serves as
         ' the baseline.
         If FileName = "" Then
-            fs = System.IO.File.Open(Application.StartupPath + "\FormatABTpl-SK5213.bin", IO.FileMode.Open, IO.FileAccess.Read)
+            fs = System.IO.File.Open(System.IO.Path.Combine(Application.StartupPath, FormatABTplFileName), IO.FileMode.Open, IO.FileAccess.Read)
         Else
             fs = System.IO.File.Open(FileName, IO.FileMode.Open, IO.FileAccess.Read)
         End If
@@ -602,6 +624,180 @@ Partial Public Class FrmFormatAB
             Next
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Writes the Basic and backlight controls back into FormatABG, the reverse of LoadData("Basic").
+    ''' The matrix and macro key controls write into FormatABG themselves.
+    ''' </summary>
+    Private Sub SaveGuiToBuf()
+        FormatABG.Header.Length = hexLengthL.Value Or (hexLengthH.Value << 8)
+        FormatABG.Header.FormatID = hexFormatID.Value
+        FormatABG.Header.Padding0 = hexPadding0.Value
+        FormatABG.Header.DeviceInfo.PartNo = hexPartNoL.Value Or (hexPartNoH.Value << 8)
+        FormatABG.Header.DeviceInfo.Version = hexVersionL.Value Or (hexVersionH.Value << 8)
+        FormatABG.Header.DeviceInfo.Revision = hexRevision.Value
+        FormatABG.Header.DeviceInfo.ApplicationType = hexApplication.Value
+        FormatABG.Header.MfrData(0) = hexMfrData0.Value
+        FormatABG.Header.MfrData(1) = hexMfrData1.Value
+        FormatABG.Header.MfrData(2) = hexMfrData2.Value
+        FormatABG.Header.MfrData(3) = hexMfrData3.Value
+        FormatABG.Header.MfrData(4) = hexMfrData4.Value
+        FormatABG.Header.MfrData(5) = hexMfrData5.Value
+        FormatABG.Header.MfrData(6) = hexMfrData6.Value
+        FormatABG.Header.MfrData(7) = hexMfrData7.Value
+        FormatABG.Header.MfrData(8) = hexMfrData8.Value
+        FormatABG.Header.MfrData(9) = hexMfrData9.Value
+        FormatABG.Header.MfrData(10) = hexMfrData10.Value
+        FormatABG.Header.MfrData(11) = hexMfrData11.Value
+        FormatABG.Header.MfrData(12) = hexMfrData12.Value
+        FormatABG.Header.MfrData(13) = hexMfrData13.Value
+        FormatABG.Header.MfrData(14) = hexMfrData14.Value
+        FormatABG.Header.MfrData(15) = hexMfrData15.Value
+        FormatABG.Header.MfrData(16) = hexMfrData16.Value
+        FormatABG.Header.MfrData(17) = hexMfrData17.Value
+        FormatABG.Header.MfrData(18) = hexMfrData18.Value
+        FormatABG.Header.MfrData(19) = hexMfrData19.Value
+
+        FormatABG.Header.Padding1(0) = hexPadding1_0.Value
+        FormatABG.Header.Padding1(1) = hexPadding1_1.Value
+        FormatABG.Header.Padding1(2) = hexPadding1_2.Value
+        FormatABG.Header.Padding1(3) = hexPadding1_3.Value
+        FormatABG.Header.Padding1(4) = hexPadding1_4.Value
+        FormatABG.Header.Padding1(5) = hexPadding1_5.Value
+        FormatABG.Header.Padding1(6) = hexPadding1_6.Value
+        FormatABG.Header.Padding1(7) = hexPadding1_7.Value
+        FormatABG.Header.Padding1(8) = hexPadding1_8.Value
+        FormatABG.Header.Padding1(9) = hexPadding1_9.Value
+        FormatABG.Header.Padding1(10) = hexPadding1_10.Value
+        FormatABG.Header.Padding1(11) = hexPadding1_11.Value
+        FormatABG.Header.Padding1(12) = hexPadding1_12.Value
+        FormatABG.Header.Padding1(13) = hexPadding1_13.Value
+        FormatABG.Header.Padding1(14) = hexPadding1_14.Value
+        FormatABG.Header.Padding1(15) = hexPadding1_15.Value
+        FormatABG.Header.Padding1(16) = hexPadding1_16.Value
+        FormatABG.Header.Padding1(17) = hexPadding1_17.Value
+        FormatABG.Header.Padding1(18) = hexPadding1_18.Value
+        FormatABG.Header.Padding1(19) = hexPadding1_19.Value
+        FormatABG.Header.Padding1(20) = hexPadding1_20.Value
+        FormatABG.Header.Padding1(21) = hexPadding1_21.Value
+        FormatABG.Header.Padding1(22) = hexPadding1_22.Value
+        FormatABG.Header.Padding1(23) = hexPadding1_23.Value
+        FormatABG.Header.Padding1(24) = hexPadding1_24.Value
+        FormatABG.Header.Padding1(25) = hexPadding1_25.Value
+        FormatABG.Header.Padding1(26) = hexPadding1_26.Value
+        FormatABG.Header.Padding1(27) = hexPadding1_27.Value
+        FormatABG.Header.Padding1(28) = hexPadding1_28.Value
+        FormatABG.Header.Padding1(29) = hexPadding1_29.Value
+        FormatABG.Header.Padding1(30) = hexPadding1_30.Value
+        FormatABG.Header.Padding1(31) = hexPadding1_31.Value
+        FormatABG.Header.Padding1(32) = hexPadding1_32.Value
+        FormatABG.Header.Padding1(33) = hexPadding1_33.Value
+        FormatABG.Header.Padding1(34) = hexPadding1_34.Value
+        FormatABG.Header.Padding1(35) = hexPadding1_35.Value
+        FormatABG.Header.Padding1(36) = hexPadding1_36.Value
+        FormatABG.Header.Padding1(37) = hexPadding1_37.Value
+        FormatABG.Header.Padding1(38) = hexPadding1_38.Value
+        FormatABG.Header.Padding1(39) = hexPadding1_39.Value
+        FormatABG.Header.Padding1(40) = hexPadding1_40.Value
+        FormatABG.Header.Padding1(41) = hexPadding1_41.Value
+        FormatABG.Header.Padding1(42) = hexPadding1_42.Value
+        FormatABG.Header.Padding1(43) = hexPadding1_43.Value
+
+        FormatABG.GhostDisabledFlagByte(0) = hexCol00GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(1) = hexCol01GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(2) = hexCol02GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(3) = hexCol03GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(4) = hexCol04GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(5) = hexCol05GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(6) = hexCol06GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(7) = hexCol07GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(8) = hexCol08GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(9) = hexCol09GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(10) = hexCol10GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(11) = hexCol11GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(12) = hexCol12GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(13) = hexCol13GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(14) = hexCol14GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(15) = hexCol15GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(16) = hexCol16GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(17) = hexCol17GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(18) = hexCol18GhostDisabled.Value
+        FormatABG.GhostDisabledFlagByte(19) = hexCol19GhostDisabled.Value
+
+        ' Only bits 8, 9 and 10 belong to the checkboxes; the other Flags bits are kept.
+        FormatABG.SFuncControl.Backlight4Pwm.Flags = FormatABG.SFuncControl.Backlight4Pwm.Flags And Not &H700UI
+        If chkPWMAutoOffEn.Checked Then FormatABG.SFuncControl.Backlight4Pwm.Flags = FormatABG.SFuncControl.Backlight4Pwm.Flags Or &H100UI
+        If chkPWMAutoKeyOn.Checked Then FormatABG.SFuncControl.Backlight4Pwm.Flags = FormatABG.SFuncControl.Backlight4Pwm.Flags Or &H200UI
+        If chkPWMAutoPorOn.Checked Then FormatABG.SFuncControl.Backlight4Pwm.Flags = FormatABG.SFuncControl.Backlight4Pwm.Flags Or &H400UI
+
+        FormatABG.SFuncControl.Backlight4Pwm.Pwm(0).Period = hexPWM0PeriodL.Value Or (hexPWM0PeriodH.Value << 8)
+        FormatABG.SFuncControl.Backlight4Pwm.Pwm(0).Duty = hexPWM0DutyL.Value Or (hexPWM0DutyH.Value << 8)
+        FormatABG.SFuncControl.Backlight4Pwm.Pwm(1).Period = hexPWM123PeriodL.Value Or (hexPWM123PeriodH.Value << 8)
+        FormatABG.SFuncControl.Backlight4Pwm.Pwm(1).Duty = hexPWM1DutyL.Value Or (hexPWM1DutyH.Value << 8)
+        FormatABG.SFuncControl.Backlight4Pwm.Pwm(2).Duty = hexPWM2DutyL.Value Or (hexPWM2DutyH.Value << 8)
+        FormatABG.SFuncControl.Backlight4Pwm.Pwm(3).Duty = hexPWM3DutyL.Value Or (hexPWM3DutyH.Value << 8)
+
+        FormatABG.SFuncControl.Backlight4Pwm.Backlight_AutoOffTimeout = hexPWMAutoOffTimeL2.Value Or (hexPWMAutoOffTimeL1.Value << 8) _
+            Or (hexPWMAutoOffTimeH1.Value << 16) Or (hexPWMAutoOffTimeH2.Value << 24)
+    End Sub
+
+    Private Sub hexPWM0PeriodH_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles hexPWM0PeriodH.Load
+        hexPWM0PeriodH.Value = CByte((FormatABG.SFuncControl.Backlight4Pwm.Pwm(0).Period >> 8) And &HFF)
+    End Sub
+
+    ' Each page's Tag holds the key LoadData fills it with.
+    Private Sub tabFAB_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabFAB.SelectedIndexChanged
+        If tabFAB.SelectedTab IsNot Nothing Then LoadData(tabFAB.SelectedTab.Tag)
+    End Sub
+
+    Private Sub AddUcfabMacroKeyEventHandlerDefinitionChanged()
+        Dim ctl As Control
+
+        For Each tpg As TabPage In New TabPage() {tpgMacroKeys0, tpgMacroKeys1, tpgMacroKeys2, tpgMacroKeys3, tpgMacroKeys4, tpgMacroKeys5}
+            For Each ctl In tpg.Controls
+                If TypeOf ctl Is UCFABMacroKey Then
+                    AddHandler CType(ctl, UCFABMacroKey).DefinitionChanged, AddressOf UcfabMacroKey_DefinitionChanged
+                End If
+            Next
+        Next
+    End Sub
+
+    ' Reloads the page of the key whose entry the Edit dialog changed.
+    Private Sub UcfabMacroKey_DefinitionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        LoadData(CType(sender, Control).Parent.Tag)
+    End Sub
+
+    Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
+        Dim frm As New HidCmd.FrmLogo
+        frm.ShowDialog()
+    End Sub
+
+    Private Sub mnuImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImport.Click
+        If ImportFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            ImportMatrices(ImportFileDialog1.FileName)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Copies Matrix0 to Matrix3 of the image in the file into FormatABG and shows them again.
+    ''' </summary>
+    Private Sub ImportMatrices(ByVal path As String)
+        Dim fs As System.IO.FileStream
+        Dim oFAB As New CFormatAB
+
+        fs = System.IO.File.Open(path, IO.FileMode.Open, IO.FileAccess.Read)
+        oFAB.Load(fs)
+        fs.Close()
+        FormatABG.Matrix0 = oFAB.Matrix0
+        FormatABG.Matrix1 = oFAB.Matrix1
+        FormatABG.Matrix2 = oFAB.Matrix2
+        FormatABG.Matrix3 = oFAB.Matrix3
+        Matrix0Page_IsLoaded = False
+        Matrix1Page_IsLoaded = False
+        Matrix2Page_IsLoaded = False
+        Matrix3Page_IsLoaded = False
+        LoadData(tabFAB.SelectedTab.Tag)
     End Sub
 
 End Class

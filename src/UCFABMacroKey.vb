@@ -5,6 +5,11 @@
 Public Class UCFABMacroKey
     Private IsInInit As Boolean
 
+    ''' <summary>
+    ''' Raised after the Edit dialog has changed this key's entry.
+    ''' </summary>
+    Public Event DefinitionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+
     Private Sub UCFABMacroKey_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The designer lays the three panels out in a stack, so they are moved onto pnlMacro's
         ' spot and only one is visible at a time.
@@ -122,6 +127,7 @@ Public Class UCFABMacroKey
         ' The entry is shown again from the table only when the dialog returns OK.
         If xForm.ShowDialog = Windows.Forms.DialogResult.OK Then
             LoadData()
+            RaiseEvent DefinitionChanged(Me, System.EventArgs.Empty)
         End If
     End Sub
 End Class
