@@ -102,7 +102,8 @@ Partial Class FrmFormatAB
         Me.btnNew = New ToolStripButton("New")
         Me.btnOpen = New ToolStripButton("Open")
         Me.btnSave = New ToolStripButton("Save")
-        Me.ToolStrip1 = New ToolStrip(Me.btnNew, Me.btnOpen, Me.btnSave)
+        Me.ToolStrip1 = New ToolStrip()
+        Me.ToolStrip1.Items.AddRange(New ToolStripItem() {Me.btnNew, Me.btnOpen, Me.btnSave})
         Me.CtxMenuItemNew = New ToolStripMenuItem("New")
         Me.CtxMenuItemOpen = New ToolStripMenuItem("Open...")
         Me.CtxMenuItemSave = New ToolStripMenuItem("Save")
@@ -292,7 +293,7 @@ Partial Class FrmFormatAB
         lbl.AutoSize = True
         lbl.Text = caption
         lbl.Location = New System.Drawing.Point(10 + (cell Mod 6) * 160, 13 + (cell \ 6) * 26)
-        ctl.Location = New System.Drawing.Point(130 + (cell Mod 6) * 160, 10 + (cell \ 6) * 26)
+        ctl.Location = New System.Drawing.Point(135 + (cell Mod 6) * 160, 10 + (cell \ 6) * 26)
         ctl.Size = New System.Drawing.Size(30, 20)
         page.Controls.Add(lbl)
         page.Controls.Add(ctl)
