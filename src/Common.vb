@@ -458,122 +458,125 @@ Public Class CFormatAB
         ' BinaryReader reads multi-byte values little-endian. For example, the stored bytes 34
         ' 12 give a UInt16 of &H1234.
         Dim reader As System.IO.BinaryReader = New System.IO.BinaryReader(dataStream)
-        Me.Header.Length = reader.ReadUInt16
-        Me.Header.FormatID = reader.ReadByte
-        Me.Header.Padding0 = reader.ReadByte
+        Try
+            Me.Header.Length = reader.ReadUInt16
+            Me.Header.FormatID = reader.ReadByte
+            Me.Header.Padding0 = reader.ReadByte
 
-        If Me.Header.FormatID <> conFormatID Then
+            If Me.Header.FormatID <> conFormatID Then
 
-        End If
+            End If
 
-        ' DeviceInfo is a structure field, so assigning through Me.Header.DeviceInfo changes
-        ' the stored value itself and not a copy.
-        Me.Header.DeviceInfo.PartNo = reader.ReadUInt16
-        Me.Header.DeviceInfo.Version = reader.ReadUInt16
-        Me.Header.DeviceInfo.Revision = reader.ReadByte
-        Me.Header.DeviceInfo.ApplicationType = reader.ReadByte
+            ' DeviceInfo is a structure field, so assigning through Me.Header.DeviceInfo changes
+            ' the stored value itself and not a copy.
+            Me.Header.DeviceInfo.PartNo = reader.ReadUInt16
+            Me.Header.DeviceInfo.Version = reader.ReadUInt16
+            Me.Header.DeviceInfo.Revision = reader.ReadByte
+            Me.Header.DeviceInfo.ApplicationType = reader.ReadByte
 
-        ' ReadBytes replaces the array. If the stream ends early, it returns fewer bytes than
-        ' requested, whereas ReadByte and ReadUInt16 throw EndOfStreamException.
-        Me.Header.MfrData = reader.ReadBytes(conMfrDataByteNum)
-        Me.Header.Padding1 = reader.ReadBytes(conPadding1ByteNum)
+            ' ReadBytes replaces the array. If the stream ends early, it returns fewer bytes than
+            ' requested, whereas ReadByte and ReadUInt16 throw EndOfStreamException.
+            Me.Header.MfrData = reader.ReadBytes(conMfrDataByteNum)
+            Me.Header.Padding1 = reader.ReadBytes(conPadding1ByteNum)
 
-        ' The four single bytes, including the pads, are read and later written back, so a
-        ' load followed by a save keeps them as they were.
-        Me.SFuncControl.ShiftInputs.NumOf = reader.ReadByte
-        Me.SFuncControl.ShiftInputs.Pad0 = reader.ReadByte
-        Me.SFuncControl.ShiftInputs.Pad1 = reader.ReadByte
-        Me.SFuncControl.ShiftInputs.Pad2 = reader.ReadByte
-        Me.SFuncControl.ShiftInputs.Enabled = reader.ReadUInt64
+            ' The four single bytes, including the pads, are read and later written back, so a
+            ' load followed by a save keeps them as they were.
+            Me.SFuncControl.ShiftInputs.NumOf = reader.ReadByte
+            Me.SFuncControl.ShiftInputs.Pad0 = reader.ReadByte
+            Me.SFuncControl.ShiftInputs.Pad1 = reader.ReadByte
+            Me.SFuncControl.ShiftInputs.Pad2 = reader.ReadByte
+            Me.SFuncControl.ShiftInputs.Enabled = reader.ReadUInt64
 
-        Me.SFuncControl.SwitchKb.NumOf = reader.ReadByte
-        Me.SFuncControl.SwitchKb.DownDebounceTimeout = reader.ReadByte
-        Me.SFuncControl.SwitchKb.UpDebounceTimeout = reader.ReadByte
-        Me.SFuncControl.SwitchKb.Pad = reader.ReadByte
-        Me.SFuncControl.SwitchKb.Enabled = reader.ReadUInt64
+            Me.SFuncControl.SwitchKb.NumOf = reader.ReadByte
+            Me.SFuncControl.SwitchKb.DownDebounceTimeout = reader.ReadByte
+            Me.SFuncControl.SwitchKb.UpDebounceTimeout = reader.ReadByte
+            Me.SFuncControl.SwitchKb.Pad = reader.ReadByte
+            Me.SFuncControl.SwitchKb.Enabled = reader.ReadUInt64
 
-        Me.SFuncControl.Rotary.NumOf = reader.ReadByte
-        Me.SFuncControl.Rotary.Pad0 = reader.ReadByte
-        Me.SFuncControl.Rotary.Pad1 = reader.ReadByte
-        Me.SFuncControl.Rotary.Pad2 = reader.ReadByte
-        Me.SFuncControl.Rotary.Enabled = reader.ReadUInt64
-        Me.SFuncControl.Rotary.IsHalfDetentFlags = reader.ReadUInt32
+            Me.SFuncControl.Rotary.NumOf = reader.ReadByte
+            Me.SFuncControl.Rotary.Pad0 = reader.ReadByte
+            Me.SFuncControl.Rotary.Pad1 = reader.ReadByte
+            Me.SFuncControl.Rotary.Pad2 = reader.ReadByte
+            Me.SFuncControl.Rotary.Enabled = reader.ReadUInt64
+            Me.SFuncControl.Rotary.IsHalfDetentFlags = reader.ReadUInt32
 
-        Me.SFuncControl.ExtShiftOutputs.NumOf = reader.ReadByte
-        Me.SFuncControl.ExtShiftOutputs.Pad0 = reader.ReadByte
-        Me.SFuncControl.ExtShiftOutputs.Pad1 = reader.ReadByte
-        Me.SFuncControl.ExtShiftOutputs.Pad2 = reader.ReadByte
-        Me.SFuncControl.ExtShiftOutputs.PowerOnStates = reader.ReadUInt32
-        Me.SFuncControl.ExtShiftOutputs.Inverted = reader.ReadUInt32
+            Me.SFuncControl.ExtShiftOutputs.NumOf = reader.ReadByte
+            Me.SFuncControl.ExtShiftOutputs.Pad0 = reader.ReadByte
+            Me.SFuncControl.ExtShiftOutputs.Pad1 = reader.ReadByte
+            Me.SFuncControl.ExtShiftOutputs.Pad2 = reader.ReadByte
+            Me.SFuncControl.ExtShiftOutputs.PowerOnStates = reader.ReadUInt32
+            Me.SFuncControl.ExtShiftOutputs.Inverted = reader.ReadUInt32
 
-        Me.SFuncControl.ShiftOutputs.NumOf = reader.ReadByte
-        Me.SFuncControl.ShiftOutputs.Pad0 = reader.ReadByte
-        Me.SFuncControl.ShiftOutputs.Pad1 = reader.ReadByte
-        Me.SFuncControl.ShiftOutputs.Pad2 = reader.ReadByte
-        ' These are 32 bytes each, read straight into new arrays.
-        Me.SFuncControl.ShiftOutputs.PowerOnStates = reader.ReadBytes(CFormatAB.CShiftOutputs_Settings.SHIFT_OUTPUTS_NUM_OF_IC)
-        Me.SFuncControl.ShiftOutputs.Inverted = reader.ReadBytes(CFormatAB.CShiftOutputs_Settings.SHIFT_OUTPUTS_NUM_OF_IC)
+            Me.SFuncControl.ShiftOutputs.NumOf = reader.ReadByte
+            Me.SFuncControl.ShiftOutputs.Pad0 = reader.ReadByte
+            Me.SFuncControl.ShiftOutputs.Pad1 = reader.ReadByte
+            Me.SFuncControl.ShiftOutputs.Pad2 = reader.ReadByte
+            ' These are 32 bytes each, read straight into new arrays.
+            Me.SFuncControl.ShiftOutputs.PowerOnStates = reader.ReadBytes(CFormatAB.CShiftOutputs_Settings.SHIFT_OUTPUTS_NUM_OF_IC)
+            Me.SFuncControl.ShiftOutputs.Inverted = reader.ReadBytes(CFormatAB.CShiftOutputs_Settings.SHIFT_OUTPUTS_NUM_OF_IC)
 
-        Me.SFuncControl.Backlight4Pwm.Flags = reader.ReadUInt32
-        ' Four Period/Duty pairs, each read in that order, matching the loop in Save1.
-        For intI = 0 To Me.SFuncControl.Backlight4Pwm.Pwm.Length - 1
-            Me.SFuncControl.Backlight4Pwm.Pwm(intI).Period = reader.ReadUInt16
-            Me.SFuncControl.Backlight4Pwm.Pwm(intI).Duty = reader.ReadUInt16
-        Next
-        Me.SFuncControl.Backlight4Pwm.Backlight_AutoOffTimeout = reader.ReadUInt32
+            Me.SFuncControl.Backlight4Pwm.Flags = reader.ReadUInt32
+            ' Four Period/Duty pairs, each read in that order, matching the loop in Save1.
+            For intI = 0 To Me.SFuncControl.Backlight4Pwm.Pwm.Length - 1
+                Me.SFuncControl.Backlight4Pwm.Pwm(intI).Period = reader.ReadUInt16
+                Me.SFuncControl.Backlight4Pwm.Pwm(intI).Duty = reader.ReadUInt16
+            Next
+            Me.SFuncControl.Backlight4Pwm.Backlight_AutoOffTimeout = reader.ReadUInt32
 
-        ' The DAC count and enable mask are two bytes each, unlike the one-byte NumOf fields
-        ' of the other records.
-        Me.SFuncControl.Dac.NumOf = reader.ReadUInt16
-        Me.SFuncControl.Dac.Enabled = reader.ReadUInt16
-        For intI = 0 To CFormatAB.CDac_Settings.DAC_NUM - 1
-            Me.SFuncControl.Dac.PowerOnValue(intI) = reader.ReadUInt16
-        Next
+            ' The DAC count and enable mask are two bytes each, unlike the one-byte NumOf fields
+            ' of the other records.
+            Me.SFuncControl.Dac.NumOf = reader.ReadUInt16
+            Me.SFuncControl.Dac.Enabled = reader.ReadUInt16
+            For intI = 0 To CFormatAB.CDac_Settings.DAC_NUM - 1
+                Me.SFuncControl.Dac.PowerOnValue(intI) = reader.ReadUInt16
+            Next
 
-        ' Reads 10 bytes, the length of the array the constructor allocated, and brings the
-        ' read position to offset 240.
-        Me.SFuncControl.Padding2 = reader.ReadBytes(Me.SFuncControl.Padding2.Length)
-
-
-        ' The layers follow directly at offset 240, in order 0 to 3.
-        Me.Matrix0 = reader.ReadBytes(conMatrixSize)
-        Me.Matrix1 = reader.ReadBytes(conMatrixSize)
-        Me.Matrix2 = reader.ReadBytes(conMatrixSize)
-        Me.Matrix3 = reader.ReadBytes(conMatrixSize)
+            ' Reads 10 bytes, the length of the array the constructor allocated, and brings the
+            ' read position to offset 240.
+            Me.SFuncControl.Padding2 = reader.ReadBytes(Me.SFuncControl.Padding2.Length)
 
 
-        ' Reads 256 entries at 6 bytes each, 1536 bytes in all, ending at offset 2416.
-        For intI = 0 To conScanCodeTableSize - 1
-            Me.ScanCodeTable(intI).Flag = reader.ReadByte
-            Me.ScanCodeTable(intI).USBCode1 = reader.ReadByte
-            Me.ScanCodeTable(intI).USBCode0 = reader.ReadByte
-            Me.ScanCodeTable(intI).PS2Set1Code = reader.ReadByte
-            Me.ScanCodeTable(intI).PS2Set2Code = reader.ReadByte
-            Me.ScanCodeTable(intI).PS2Set3Code = reader.ReadByte
-        Next
+            ' The layers follow directly at offset 240, in order 0 to 3.
+            Me.Matrix0 = reader.ReadBytes(conMatrixSize)
+            Me.Matrix1 = reader.ReadBytes(conMatrixSize)
+            Me.Matrix2 = reader.ReadBytes(conMatrixSize)
+            Me.Matrix3 = reader.ReadBytes(conMatrixSize)
 
-        ' These six tables are 18 + 18 + 144 + 96 + 20 + 356 = 652 bytes, which bring the
-        ' position to 3068.
-        Me.PS2Set3KeyTypeTypematic = reader.ReadBytes(conPS2Set3KeyTypeTableSize)
-        Me.PS2Set3KeyTypeMakeOnly = reader.ReadBytes(conPS2Set3KeyTypeTableSize)
-        Me.ExtPS2CodeToSKey = reader.ReadBytes(conExtPS2CodeToSKeySize)
-        Me.ExtPS2E0CodeToSKey = reader.ReadBytes(conExtPS2E0CodeToSKeySize)
-        Me.GhostDisabledFlagByte = reader.ReadBytes(conGhostDisabledFlagByteSize)
-        Me.Unused = reader.ReadBytes(conUnusedByteNum)
 
-        ' The last four bytes, at offset 3068, hold the stored checksum.
-        Me.CRC = reader.ReadUInt32
+            ' Reads 256 entries at 6 bytes each, 1536 bytes in all, ending at offset 2416.
+            For intI = 0 To conScanCodeTableSize - 1
+                Me.ScanCodeTable(intI).Flag = reader.ReadByte
+                Me.ScanCodeTable(intI).USBCode1 = reader.ReadByte
+                Me.ScanCodeTable(intI).USBCode0 = reader.ReadByte
+                Me.ScanCodeTable(intI).PS2Set1Code = reader.ReadByte
+                Me.ScanCodeTable(intI).PS2Set2Code = reader.ReadByte
+                Me.ScanCodeTable(intI).PS2Set3Code = reader.ReadByte
+            Next
 
-        ' Recomputes the sum from the fields just loaded, so CalculatedCRC can be checked
-        ' against the CRC read from the file.
-        CalculateCRC()
+            ' These six tables are 18 + 18 + 144 + 96 + 20 + 356 = 652 bytes, which bring the
+            ' position to 3068.
+            Me.PS2Set3KeyTypeTypematic = reader.ReadBytes(conPS2Set3KeyTypeTableSize)
+            Me.PS2Set3KeyTypeMakeOnly = reader.ReadBytes(conPS2Set3KeyTypeTableSize)
+            Me.ExtPS2CodeToSKey = reader.ReadBytes(conExtPS2CodeToSKeySize)
+            Me.ExtPS2E0CodeToSKey = reader.ReadBytes(conExtPS2E0CodeToSKeySize)
+            Me.GhostDisabledFlagByte = reader.ReadBytes(conGhostDisabledFlagByteSize)
+            Me.Unused = reader.ReadBytes(conUnusedByteNum)
 
-        ' Restores the default key names, replacing any edited ones, and clears
-        ' IsSKKeyModified.
-        GenerateSKKeyName()
+            ' The last four bytes, at offset 3068, hold the stored checksum.
+            Me.CRC = reader.ReadUInt32
 
-        ' Closing the BinaryReader also closes the caller's stream.
-        reader.Close()
+            ' Recomputes the sum from the fields just loaded, so CalculatedCRC can be checked
+            ' against the CRC read from the file.
+            CalculateCRC()
+
+            ' Restores the default key names, replacing any edited ones, and clears
+            ' IsSKKeyModified.
+            GenerateSKKeyName()
+
+        Finally
+            ' Closing the BinaryReader also closes the caller's stream, even when a read throws.
+            reader.Close()
+        End Try
 
     End Sub
 

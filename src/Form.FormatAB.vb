@@ -135,7 +135,8 @@ Partial Public Class FrmFormatAB
             Ans = MsgBox("Save changes to the document?", MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNoCancel)
             Select Case Ans
                 Case MsgBoxResult.Yes
-                    Save()
+                    ' A cancelled save dialog keeps the current document, as Cancel does.
+                    If Not Save() Then Exit Sub
                 Case MsgBoxResult.Cancel
                     ' Cancel leaves the current document and FileName untouched.
                     Exit Sub
@@ -182,7 +183,7 @@ Partial Public Class FrmFormatAB
             Ans = MsgBox("Save changes to the document?", MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNoCancel)
             Select Case Ans
                 Case MsgBoxResult.Yes
-                    Save()
+                    If Not Save() Then Exit Sub
                 Case MsgBoxResult.No       'Do nothing continue...
                 Case MsgBoxResult.Cancel : Exit Sub
             End Select

@@ -92,8 +92,10 @@ Public Class FrmEditMacroFunc
                 '如果是普通键，inity后4位为0，usbcode的bit2,no use
                 ScanCodeEntry.Flag = &H0
                 ScanCodeEntry.USBCode1 = 0
+                ' Set 3 E0 sets both top bits, so Load still sees a normal key and not the
+                ' function-key marker &H40.
                 If chkPS2Set3E0.Checked Then
-                    ScanCodeEntry.Flag = ScanCodeEntry.Flag Or &H40
+                    ScanCodeEntry.Flag = ScanCodeEntry.Flag Or &HC0
                 End If
                 If chkPS2Set12E0.Checked Then
                     ScanCodeEntry.Flag = ScanCodeEntry.Flag Or &H8

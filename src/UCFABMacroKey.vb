@@ -91,6 +91,8 @@ Public Class UCFABMacroKey
                             lblUSBCode.Text = "Pg1"
                         Case &H80
                             lblUSBCode.Text = "PgC"
+                        Case Else
+                            lblUSBCode.Text = ""
                     End Select
                     ' For example, USBCode1=&H47 and USBCode0=&H2A show "Pg1 - 72A".
                     lblUSBCode.Text = lblUSBCode.Text & " - " & Hex(.USBCode1 And &H3F) & (Hex(.USBCode0))
@@ -129,5 +131,6 @@ Public Class UCFABMacroKey
             LoadData()
             RaiseEvent DefinitionChanged(Me, System.EventArgs.Empty)
         End If
+        xForm.Dispose()
     End Sub
 End Class

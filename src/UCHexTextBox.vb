@@ -10,7 +10,7 @@ Public Class UCHexTextBox
             txtInput.Text = ValueToHex(aValue)
             ' Setting Text also fires TextChanged. The value is reparsed from the padded text,
             ' e.g. 5 shows "05".
-            lValue = CInt("&H" & txtInput.Text)
+            lValue = CLng("&H" & txtInput.Text)
         End Set
     End Property
 
@@ -21,7 +21,7 @@ Public Class UCHexTextBox
             If txtInput.TextLength = 0 Then
                 lValue = 0
             Else
-                lValue = CInt("&H" & txtInput.Text)
+                lValue = CLng("&H" & txtInput.Text)
             End If
 
         Catch ex As Exception

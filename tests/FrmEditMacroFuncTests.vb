@@ -2,8 +2,9 @@ Imports FlexKeyMatrixEditor
 
 Public Class FrmEditMacroFuncTests
     ' Shows the dialog on a fresh entry, lets pick choose values, and closes it with the button.
-    Private Shared Function Edit(ByVal pick As Action(Of FrmEditMacroFunc), ByVal ok As Boolean) As CFormatAB.CScanCodeEntry
-        Dim entry As New CFormatAB.CScanCodeEntry With {.Flag = &H2, .USBCode1 = &H11, .USBCode0 = &H22, .PS2Set1Code = &H33}
+    Private Shared Function Edit(ByVal pick As Action(Of FrmEditMacroFunc), ByVal ok As Boolean,
+                                 Optional ByVal entry As CFormatAB.CScanCodeEntry = Nothing) As CFormatAB.CScanCodeEntry
+        If entry Is Nothing Then entry = New CFormatAB.CScanCodeEntry With {.Flag = &H2, .USBCode1 = &H11, .USBCode0 = &H22, .PS2Set1Code = &H33}
         Using dlg As New FrmEditMacroFunc
             dlg.ScanCodeEntry = entry
             Ui.WithModal(Sub() dlg.ShowDialog(),
@@ -53,8 +54,18 @@ Public Class FrmEditMacroFuncTests
                              d.chkPS2Set3E0.Checked = True
                              d.chkPS2Set12ShiftNumlock.Checked = True
                          End Sub, True)
-        Assert.Equal(&H41, entry.Flag)
+        Assert.Equal(&HC1, entry.Flag)
         Assert.Equal(&H82, entry.USBCode1)
+        Assert.Equal(&H3A, entry.USBCode0)
+
+        ' Opened again, the entry is still a normal key with Set 3 E0, and OK keeps it so.
+        Dim normal, e0 As Boolean
+        Edit(Sub(d)
+                 normal = d.rbNormalKey.Checked
+                 e0 = d.chkPS2Set3E0.Checked
+             End Sub, True, entry)
+        Assert.True(normal And e0)
+        Assert.Equal(&HC1, entry.Flag)
         Assert.Equal(&H3A, entry.USBCode0)
     End Sub
 

@@ -154,4 +154,17 @@ Public Class FrmFormatABTests
             Assert.Equal(4, saved.ScanCodeTable(3).USBCode1)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub YesThenACancelledSaveKeepsTheEditsOnNewAndOpen()
+        Using frm = ShowMain()
+            Type(frm.hexMfrData0, "12")
+            For Each item In {frm.mnuNew, frm.mnuOpen}
+                ' Yes to the prompt, then Cancel in the save dialog; an Open dialog would be a third.
+                Assert.Equal(2, AnswerDialogs(Sub() item.PerformClick(), DialogResult.Yes))
+                Assert.Equal(&H12L, frm.hexMfrData0.Value)
+                Assert.Equal(&H12, FormatABG.Header.MfrData(0))
+            Next
+        End Using
+    End Sub
 End Class

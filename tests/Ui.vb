@@ -56,4 +56,22 @@ Module Ui
     Sub SaveFile(ByVal f As FlexKeyMatrixEditor.CFormatAB, ByVal path As String)
         f.Save(System.IO.File.Create(path))
     End Sub
+    ''' <summary>
+    ''' Runs show and answers each dialog it opens: the first with first, every later one with
+    ''' Cancel. Returns how many dialogs were answered.
+    ''' </summary>
+    Function AnswerDialogs(ByVal show As Action, ByVal first As DialogResult) As Integer
+        Dim count = 0
+        Dim tmr As New Timer With {.Interval = 200}
+        AddHandler tmr.Tick, Sub()
+                                 Dim dlg = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal)
+                                 If dlg Is Nothing Then Return
+                                 dlg.DialogResult = If(count = 0, first, DialogResult.Cancel)
+                                 count += 1
+                             End Sub
+        tmr.Start()
+        show()
+        tmr.Dispose()
+        Return count
+    End Function
 End Module
