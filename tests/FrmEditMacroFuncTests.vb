@@ -1,7 +1,7 @@
 Imports FlexKeyMatrixEditor
 
 Public Class FrmEditMacroFuncTests
-    ' Shows the dialog on a fresh entry, lets pick choose values, and closes it with the button.
+    ' Shows the dialog on entry, or on a fresh one, lets pick choose values, and closes it with the button.
     Private Shared Function Edit(ByVal pick As Action(Of FrmEditMacroFunc), ByVal ok As Boolean,
                                  Optional ByVal entry As CFormatAB.CScanCodeEntry = Nothing) As CFormatAB.CScanCodeEntry
         If entry Is Nothing Then entry = New CFormatAB.CScanCodeEntry With {.Flag = &H2, .USBCode1 = &H11, .USBCode0 = &H22, .PS2Set1Code = &H33}

@@ -56,6 +56,7 @@ Module Ui
     Sub SaveFile(ByVal f As FlexKeyMatrixEditor.CFormatAB, ByVal path As String)
         f.Save(System.IO.File.Create(path))
     End Sub
+
     ''' <summary>
     ''' Runs show and answers each dialog it opens: the first with first, every later one with
     ''' Cancel. Returns how many dialogs were answered.
