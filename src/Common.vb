@@ -449,7 +449,6 @@ Public Class CFormatAB
     ''' </summary>
     Public Sub Load(ByVal dataStream As System.IO.Stream)
         Dim intI As Integer
-        Dim Buffer() As Byte = New Byte(2 - 1) {}
 
         If dataStream.Length < conFileSize Then
 
@@ -630,12 +629,11 @@ Public Class CFormatAB
     ''' </summary>
     Public Sub Save1(ByVal dataStream As System.IO.Stream)
 
-        Dim inti, intj As Integer
+        Dim inti As Integer
 
         ' BinaryWriter writes little-endian, so UInt16 &H1234 goes out as the bytes 34 12,
         ' matching what Load expects.
         Dim binWriter As System.IO.BinaryWriter = New System.IO.BinaryWriter(dataStream)
-        Dim intPos As Integer = CInt(dataStream.Position)
 
         binWriter.Write(Me.Header.Length)
         binWriter.Write(Me.Header.FormatID)
@@ -1064,7 +1062,6 @@ Module Common
         ' This must run before any form is created, or the controls draw without visual
         ' styles.
         Application.EnableVisualStyles()
-        Dim FormatAB1 As New FrmFormatAB
         ' Application.Run shows a new main form and blocks until that form closes, which ends
         ' the program.
         Application.Run(New FrmFormatAB)

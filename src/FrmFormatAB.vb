@@ -36,14 +36,6 @@ Partial Public Class FrmFormatAB
     ''' splash, before sizing the form.
     ''' </summary>
     Private Sub FrmFormatAB_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim tpg As TabPage
-        Dim objUCFABMatrix0Key As UCFABMatrix0Key
-        Dim objUCFABMatrix1Key As UCFABMatrix1Key
-        Dim objUCFABMatrix2Key As UCFABMatrix2Key
-        Dim objUCFABMatrix3Key As UCFABMatrix3Key
-        Dim objUCFABMacroKey As UCFABMacroKey
-        Dim ctl As Control
-
         tabFAB.Dock = DockStyle.Fill
         tabFAB.SelectedIndex = 0
 
@@ -100,16 +92,12 @@ Partial Public Class FrmFormatAB
     End Sub
 
     Private Sub SetTitle()
-        Dim idx As Integer
-
-        idx = Application.ProductVersion.IndexOf(".") 'Major
-        idx = Application.ProductVersion.IndexOf(".", idx + 1) 'Minor
         ' FileName is empty exactly when the document came from the template and was never saved,
         ' which the New handler sets up.
         If FileName = "" Then
-            Text = Application.ProductName + " V" + String.Format("{0}", Application.ProductVersion) + "  " + "[New]"
+            Text = Application.ProductName + " V" + Application.ProductVersion + "  " + "[New]"
         Else
-            Text = Application.ProductName + " V" + String.Format("{0}", Application.ProductVersion) + "  " + "[" + FileName + "]"
+            Text = Application.ProductName + " V" + Application.ProductVersion + "  " + "[" + FileName + "]"
         End If
     End Sub
 
@@ -263,14 +251,14 @@ Partial Public Class FrmFormatAB
     ''' Marks every page as not yet loaded, so the next LoadData call for each page reads the new
     ''' buffer again.
     ''' </summary>
-    Private Function SetLoadFlags() As Boolean
+    Private Sub SetLoadFlags()
         BasicPages_IsLoaded = False
         Matrix0Page_IsLoaded = False
         Matrix1Page_IsLoaded = False
         Matrix2Page_IsLoaded = False
         Matrix3Page_IsLoaded = False
         MacroKeysPage_IsLoaded = False
-    End Function
+    End Sub
 
     ''' <summary>
     ''' Detects unsaved changes by loading a second CFormatAB from disk and comparing it with
@@ -336,14 +324,14 @@ Partial Public Class FrmFormatAB
             'Output report
             hexLengthL.Value = CByte(FormatABG.Header.Length And &HFF)
             hexLengthH.Value = CByte((FormatABG.Header.Length >> 8) And &HFF)
-            hexFormatID.Value = CByte(FormatABG.Header.FormatID)
-            hexPadding0.Value = CByte(FormatABG.Header.Padding0)
+            hexFormatID.Value = FormatABG.Header.FormatID
+            hexPadding0.Value = FormatABG.Header.Padding0
             hexPartNoL.Value = CByte(FormatABG.Header.DeviceInfo.PartNo And &HFF)
             hexPartNoH.Value = CByte((FormatABG.Header.DeviceInfo.PartNo >> 8) And &HFF)
             hexVersionL.Value = CByte(FormatABG.Header.DeviceInfo.Version And &HFF)
             hexVersionH.Value = CByte((FormatABG.Header.DeviceInfo.Version >> 8) And &HFF)
-            hexRevision.Value = CByte(FormatABG.Header.DeviceInfo.Revision)
-            hexApplication.Value = CByte(FormatABG.Header.DeviceInfo.ApplicationType)
+            hexRevision.Value = FormatABG.Header.DeviceInfo.Revision
+            hexApplication.Value = FormatABG.Header.DeviceInfo.ApplicationType
             ' MfrData is shown as 20 separate byte controls, indexes 0 to 19.
             hexMfrData0.Value = FormatABG.Header.MfrData(0)
             hexMfrData1.Value = FormatABG.Header.MfrData(1)
@@ -437,9 +425,9 @@ Partial Public Class FrmFormatAB
 
             ' Bits 8, 9 and 10 of Flags drive the three checkboxes. For example, Flags &H0500
             ' checks AutoOffEn and AutoPorOn and leaves AutoKeyOn clear.
-            chkPWMAutoOffEn.Checked = IIf((FormatABG.SFuncControl.Backlight4Pwm.Flags And &H100) <> 0, True, False)
-            chkPWMAutoKeyOn.Checked = IIf((FormatABG.SFuncControl.Backlight4Pwm.Flags And &H200) <> 0, True, False)
-            chkPWMAutoPorOn.Checked = IIf((FormatABG.SFuncControl.Backlight4Pwm.Flags And &H400) <> 0, True, False)
+            chkPWMAutoOffEn.Checked = (FormatABG.SFuncControl.Backlight4Pwm.Flags And &H100) <> 0
+            chkPWMAutoKeyOn.Checked = (FormatABG.SFuncControl.Backlight4Pwm.Flags And &H200) <> 0
+            chkPWMAutoPorOn.Checked = (FormatABG.SFuncControl.Backlight4Pwm.Flags And &H400) <> 0
 
             hexPWM0PeriodL.Value = CByte(FormatABG.SFuncControl.Backlight4Pwm.Pwm(0).Period And &HFF)
             hexPWM0PeriodH.Value = CByte((FormatABG.SFuncControl.Backlight4Pwm.Pwm(0).Period >> 8) And &HFF)
@@ -469,15 +457,12 @@ Partial Public Class FrmFormatAB
         End If
 
         If page = "Matrix0" And Matrix0Page_IsLoaded = False Then
-            Dim objUCFABMatrix0Key As UCFABMatrix0Key
             Dim ctl As Control
 
-            ' The new instance serves only to get its runtime Type. The test is exact type
-            ' identity, so subclasses and controls nested inside containers on the tab are not
-            ' reached.
-            objUCFABMatrix0Key = New UCFABMatrix0Key
+            ' Only key controls placed directly on the tab are reached, not ones nested inside
+            ' containers.
             For Each ctl In tpgMatrix0.Controls
-                If ctl.GetType Is objUCFABMatrix0Key.GetType Then
+                If TypeOf ctl Is UCFABMatrix0Key Then
                     Dim u As UCFABMatrix0Key
                     u = ctl
                     ' Each key control fills itself through its own LoadData.
@@ -490,12 +475,10 @@ Partial Public Class FrmFormatAB
         End If
 
         If page = "Matrix1" And Matrix1Page_IsLoaded = False Then
-            Dim objUCFABMatrix1Key As UCFABMatrix1Key
             Dim ctl As Control
 
-            objUCFABMatrix1Key = New UCFABMatrix1Key
             For Each ctl In tpgMatrix1.Controls
-                If ctl.GetType Is objUCFABMatrix1Key.GetType Then
+                If TypeOf ctl Is UCFABMatrix1Key Then
                     Dim u As UCFABMatrix1Key
                     u = ctl
                     u.LoadData()
@@ -505,12 +488,10 @@ Partial Public Class FrmFormatAB
         End If
 
         If page = "Matrix2" And Matrix2Page_IsLoaded = False Then
-            Dim objUCFABMatrix2Key As UCFABMatrix2Key
             Dim ctl As Control
 
-            objUCFABMatrix2Key = New UCFABMatrix2Key
             For Each ctl In tpgMatrix2.Controls
-                If ctl.GetType Is objUCFABMatrix2Key.GetType Then
+                If TypeOf ctl Is UCFABMatrix2Key Then
                     Dim u As UCFABMatrix2Key
                     u = ctl
                     u.LoadData()
@@ -520,12 +501,10 @@ Partial Public Class FrmFormatAB
         End If
 
         If page = "Matrix3" And Matrix3Page_IsLoaded = False Then
-            Dim objUCFABMatrix3Key As UCFABMatrix3Key
             Dim ctl As Control
 
-            objUCFABMatrix3Key = New UCFABMatrix3Key
             For Each ctl In tpgMatrix3.Controls
-                If ctl.GetType Is objUCFABMatrix3Key.GetType Then
+                If TypeOf ctl Is UCFABMatrix3Key Then
                     Dim u As UCFABMatrix3Key
                     u = ctl
                     u.LoadData()
@@ -537,12 +516,10 @@ Partial Public Class FrmFormatAB
         ' The macro-key pages have no loaded-flag check here, so every call for one of them
         ' reloads all its key controls from FormatABG.
         If page = "MacroKeys0" Then
-            Dim objUCFABMacroKey As UCFABMacroKey
             Dim ctl As Control
 
-            objUCFABMacroKey = New UCFABMacroKey
             For Each ctl In tpgMacroKeys0.Controls
-                If ctl.GetType Is objUCFABMacroKey.GetType Then
+                If TypeOf ctl Is UCFABMacroKey Then
                     Dim u As UCFABMacroKey
                     u = ctl
                     u.LoadData()
@@ -552,12 +529,10 @@ Partial Public Class FrmFormatAB
 
         ' Same reload as MacroKeys0, for the second macro tab.
         If page = "MacroKeys1" Then
-            Dim objUCFABMacroKey As UCFABMacroKey
             Dim ctl As Control
 
-            objUCFABMacroKey = New UCFABMacroKey
             For Each ctl In tpgMacroKeys1.Controls
-                If ctl.GetType Is objUCFABMacroKey.GetType Then
+                If TypeOf ctl Is UCFABMacroKey Then
                     Dim u As UCFABMacroKey
                     u = ctl
                     u.LoadData()
@@ -567,12 +542,10 @@ Partial Public Class FrmFormatAB
 
         ' Same reload, for the third macro tab.
         If page = "MacroKeys2" Then
-            Dim objUCFABMacroKey As UCFABMacroKey
             Dim ctl As Control
 
-            objUCFABMacroKey = New UCFABMacroKey
             For Each ctl In tpgMacroKeys2.Controls
-                If ctl.GetType Is objUCFABMacroKey.GetType Then
+                If TypeOf ctl Is UCFABMacroKey Then
                     Dim u As UCFABMacroKey
                     u = ctl
                     u.LoadData()
@@ -582,12 +555,10 @@ Partial Public Class FrmFormatAB
 
         ' Same reload, for the fourth macro tab.
         If page = "MacroKeys3" Then
-            Dim objUCFABMacroKey As UCFABMacroKey
             Dim ctl As Control
 
-            objUCFABMacroKey = New UCFABMacroKey
             For Each ctl In tpgMacroKeys3.Controls
-                If ctl.GetType Is objUCFABMacroKey.GetType Then
+                If TypeOf ctl Is UCFABMacroKey Then
                     Dim u As UCFABMacroKey
                     u = ctl
                     u.LoadData()
@@ -597,12 +568,10 @@ Partial Public Class FrmFormatAB
 
         ' Same reload, for the fifth macro tab.
         If page = "MacroKeys4" Then
-            Dim objUCFABMacroKey As UCFABMacroKey
             Dim ctl As Control
 
-            objUCFABMacroKey = New UCFABMacroKey
             For Each ctl In tpgMacroKeys4.Controls
-                If ctl.GetType Is objUCFABMacroKey.GetType Then
+                If TypeOf ctl Is UCFABMacroKey Then
                     Dim u As UCFABMacroKey
                     u = ctl
                     u.LoadData()
@@ -612,12 +581,10 @@ Partial Public Class FrmFormatAB
 
         ' Same reload, for the sixth and last macro tab.
         If page = "MacroKeys5" Then
-            Dim objUCFABMacroKey As UCFABMacroKey
             Dim ctl As Control
 
-            objUCFABMacroKey = New UCFABMacroKey
             For Each ctl In tpgMacroKeys5.Controls
-                If ctl.GetType Is objUCFABMacroKey.GetType Then
+                If TypeOf ctl Is UCFABMacroKey Then
                     Dim u As UCFABMacroKey
                     u = ctl
                     u.LoadData()
