@@ -12,7 +12,7 @@ Public Class FrmEditMacroExt
     ''' </summary>
     Private OriginalMacroKeyNumber As Byte
 
-    Private Sub FrmEditMacroFunc_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub FrmEditMacroExt_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Dim NewMacroKeyNumber As Integer
 
 
@@ -145,7 +145,7 @@ Public Class FrmEditMacroExt
         End If
     End Sub
 
-    Private Sub FrmEditMacroFunc_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmEditMacroExt_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim I As Integer
 
         cboKey0.BeginUpdate()

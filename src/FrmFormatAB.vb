@@ -88,7 +88,7 @@ Partial Public Class FrmFormatAB
         Me.Height = 700
         Me.Width = 1000
 
-        AddUcfabMacroKeyEventHandlerDefinitionChanged()
+        AddMacroKeyDefinitionChangedHandlers()
     End Sub
 
     Private Sub SetTitle()
@@ -719,7 +719,7 @@ Partial Public Class FrmFormatAB
         If tabFAB.SelectedTab IsNot Nothing Then LoadData(tabFAB.SelectedTab.Tag)
     End Sub
 
-    Private Sub AddUcfabMacroKeyEventHandlerDefinitionChanged()
+    Private Sub AddMacroKeyDefinitionChangedHandlers()
         Dim ctl As Control
 
         For Each tpg As TabPage In New TabPage() {tpgMacroKeys0, tpgMacroKeys1, tpgMacroKeys2, tpgMacroKeys3, tpgMacroKeys4, tpgMacroKeys5}

@@ -6,7 +6,7 @@ Public Class FrmFormatABTests
     Public Sub StartShowsTheTemplateAndNewReloadsItAfterASave()
         Using frm = ShowMain()
             Assert.EndsWith("[New]", frm.Text)
-            Assert.Equal(&HAAL, frm.hexFormatID.Value)
+            Assert.Equal(Of Long)(CFormatAB.conFormatID, frm.hexFormatID.Value)
             Assert.Equal(&HCL, frm.hexLengthH.Value)
 
             Type(frm.hexMfrData0, "12")
